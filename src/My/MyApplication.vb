@@ -1,0 +1,59 @@
+Imports System.IO
+Imports Launcher7.Model.GlobalValues
+
+Namespace My
+    Partial Friend Class MyApplication
+
+        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
+            ' Moves to the parent of the startup folder. For example, "C:\App\bin" becomes
+            ' "C:\App\bin\..". The relative "data" paths resolve from there.
+            environment.CurrentDirectory += APPLICATION_PATH
+            Try
+                ' The order matters. Folders come first, then the default files are copied, then
+                ' buttons are read before the page settings.
+                ReadApplicationFolder()
+                CheckApplicationDirectory()
+                ReadLauncherButtons()
+                ReadLauncherSetting()
+
+                ' With no argument the setup form opens. Otherwise the first argument is a page
+                ' name, and an unknown name leaves CurrentPage as Nothing.
+                If e.CommandLine.Count < 1 Then
+                    MainForm = New Launcher7.Views.MakeForm()
+                Else
+                    Launcher7.Model.GlobalValues.CurrentPage = Launcher7.Model.GlobalValues.Page(e.CommandLine(0))
+                    MainForm = New Launcher7.Views.ButtonFrame()
+                End If
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                ' Any load failure shows its message and cancels startup.
+                e.Cancel = True
+            End Try
+        End Sub
+        Private Sub CheckApplicationDirectory()
+            ' The subfolders are created only with the root. If the root exists without the
+            ' setting folder, copying fails.
+            If Not AppDirectory.Exists() Then
+                AppDirectory.Create()
+                AppLinks.Create()
+                AppSetting.Create()
+            End If
+
+            Dim db As DirectoryInfo = New DirectoryInfo("data")
+            Dim dir As String
+
+            For Each fil As FileInfo In db.GetFiles()
+                If fil.Extension = ".xml" Then
+                    dir = String.Format("{0}\{1}", AppSetting.FullName, fil.Name)
+
+                    ' Only missing files are copied, so existing user settings are never
+                    ' overwritten.
+                    If Not File.Exists(dir) Then
+                        fil.CopyTo(dir, True)
+                    End If
+                End If
+            Next
+            
+        End Sub
+    End Class
+End Namespace
