@@ -41,6 +41,18 @@ Public Class ImageButton
     Protected Shared Function ImageList_Destroy(ByVal himl As IntPtr) As IntPtr
     End Function
 
+    Protected Function CreateIconImage(ByVal path As String) As Image
+        Dim pIcon As Image = Nothing
+        ' Any path not ending in ".png" (case ignored) goes to GetIconImage. Only PNG files are
+        ' read with Image.FromFile.
+        If Right(path, 4).ToUpper <> ".PNG" Then
+            pIcon = GetIconImage(path)
+        Else
+            pIcon = Image.FromFile(path)
+        End If
+        Return pIcon
+    End Function
+
     '''<summary>
     ''' Returns an Image object from a file name
     ''' </summary>

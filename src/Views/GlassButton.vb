@@ -15,19 +15,6 @@ Partial Public NotInheritable Class GlassButton
     End Sub
 
 
-    Private Function CreateIconImage(ByVal path As String) As Image
-        Dim pIcon As Image = Nothing
-        ' Any path not ending in ".png" (case ignored) goes to GetIconImage. Only PNG files are
-        ' read with Image.FromFile.
-        If Right(path, 4).ToUpper <> ".PNG" Then
-            pIcon = GetIconImage(path)
-        Else
-            pIcon = Image.FromFile(path)
-        End If
-        Return pIcon
-    End Function
-
-
     ''' <summary>
     ''' Draws a glow that follows the cursor, clipped to the button inset 4 pixels on each side.
     ''' </summary>

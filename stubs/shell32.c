@@ -1,0 +1,48 @@
+/* Stand-in for Windows' shell32.dll, for the launcher's icons under Mono: the file information
+   and the system image lists, whose icons come from the comctl32 stand-in. */
+#include <stdint.h>
+#include <stdlib.h>
+#include <string.h>
+#include <sys/stat.h>
+
+/* The layout of the launcher's Win32.SHFILEINFO as Mono marshals it. */
+typedef struct {
+    void *hIcon;
+    intptr_t iIcon;
+    int32_t dwAttributes;
+    char szDisplayName[256];
+    char szTypeName[80];
+} SHFILEINFO;
+
+extern void *ImageList_Create(int cx, int cy, unsigned flags, int initial, int grow);
+
+/* Fails for a path that does not exist, as on Windows; otherwise gives the index of the
+   system image list's icon for a folder (1) or a file (0). Backslashes are folder separators. */
+intptr_t SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int size, int flags)
+{
+    char *local = strdup(path);
+    struct stat st;
+    int found;
+    for (char *c = local; *c; c++)
+        if (*c == '\\')
+            *c = '/';
+    found = stat(local, &st) == 0;
+    free(local);
+    if (!found)
+        return 0;
+    info->iIcon = S_ISDIR(st.st_mode) ? 1 : 0;
+    return 1;
+}
+
+/* Windows exports it by ordinal 727 alone; Mono looks that up as the name "#727". Each call
+   hands out a new list, which the caller destroys. */
+int SHGetImageList(int imageList, const void *riid, void **ppv) __asm__("\"#727\"");
+int SHGetImageList(int imageList, const void *riid, void **ppv)
+{
+    /* SHIL_LARGE, SHIL_SMALL, SHIL_EXTRALARGE, SHIL_SYSSMALL, SHIL_JUMBO */
+    static const int sizes[] = {32, 16, 48, 16, 256};
+    if (imageList < 0 || imageList > 4)
+        return (int)0x80070057; /* E_INVALIDARG */
+    *ppv = ImageList_Create(sizes[imageList], sizes[imageList], 0, 1, 0);
+    return 0;
+}
