@@ -95,10 +95,22 @@ Public NotInheritable Class LinkControl
         RaiseEvent ChangeTextEvent(Me)
     End Sub
     Private Sub btnLink_Click(sender As System.Object, e As System.EventArgs) Handles btnLink.Click
+        ChooseFile(linkText)
     End Sub
     Private Sub btnWorkPath_Click(sender As System.Object, e As System.EventArgs) Handles btnWorkPath.Click
+        Using dialog As New FolderBrowserDialog()
+            If dialog.ShowDialog() = DialogResult.OK Then workPathText.Text = dialog.SelectedPath
+        End Using
     End Sub
     Private Sub btnIconPath_Click(sender As System.Object, e As System.EventArgs) Handles btnIconPath.Click
+        ChooseFile(iconPathText)
+    End Sub
+    ''' <summary>
+    ''' The chosen file goes into the field, whose TextChanged raises ChangeTextEvent. Cancel leaves
+    ''' the field as it was.
+    ''' </summary>
+    Private Sub ChooseFile(ByVal field As TextBox)
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then field.Text = OpenFileDialog1.FileName
     End Sub
     Private Sub controlTextChanged(sender As Object, e As EventArgs)
         RaiseEvent ChangeTextEvent(Me)

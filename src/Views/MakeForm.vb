@@ -134,6 +134,7 @@ Namespace Views
                 .IconPath = sender.IconPath
                 .ReadImage()
             End With
+            mainGrid.Invalidate()
         End Sub
 #End Region
 
