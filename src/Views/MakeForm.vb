@@ -150,6 +150,8 @@ Namespace Views
                 pageTitleText.Text = pageTitle(sltIdx)
                 rightLinkCon.SetProperties()
                 Me.Invalidate(True)
+                ' Mono passes Invalidate(True) on to the panels only, not to the grid inside.
+                mainGrid.Invalidate()
             End If
         End Sub
 #End Region
