@@ -86,6 +86,13 @@ Public Class MakeFormTests
             Assert.NotEqual(shot.GetPixel(3 * 64 + 32, 32), shot.GetPixel(2 * 64 + 32, 32))
         End Using
 
+        ' Only .exe and .lnk, in lower case, fill a cell.
+        For Each other As String In {"notes.txt", "TOOL.EXE"}
+            File.WriteAllText(Path.Combine(profile.Folder, other), "")
+            Drop(Path.Combine(profile.Folder, other), 3, 0)
+            Assert.Null(form(3, 0))
+        Next
+
         Drop(shortcut, 0, 1)
         Dim copy As String = GlobalValues.AppLinks.FullName & "\Game.lnk"
         Assert.Equal("game", File.ReadAllText(copy))
