@@ -21,6 +21,10 @@ Public Class MakeFormTests
                           <Page Name="0" X_cnt="2" Y_cnt="1" Title="Tools">
                               <Row><Column>red</Column><Column>sh</Column></Row>
                           </Page>))
+        OpenForm()
+    End Sub
+
+    Private Sub OpenForm()
         form = New MakeForm()
         form.Show()
         Application.DoEvents()
@@ -142,9 +146,7 @@ Public Class MakeFormTests
     <Fact>
     Public Sub ExportWritesButtonsPagesAndShortcutsThenCloses()
         profile.Start()
-        form = New MakeForm()
-        form.Show()
-        grid = TestProfile.Find(Of GridFrame)(form, "mainGrid")
+        OpenForm()
         ChoosePage(0, "Tools")
         Type(0, 0, "b")
         Type(2, 1, "a")
@@ -177,11 +179,10 @@ Public Class MakeFormTests
                 If dialog Is Nothing Then Return
                 timer.Dispose()
                 Dim tree As TreeView = dialog.Controls.OfType(Of TreeView).FirstOrDefault()
-                If text Is Nothing Then
-                ElseIf tree Is Nothing Then
-                    dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = text
-                Else
+                If text IsNot Nothing AndAlso tree IsNot Nothing Then
                     tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = text)
+                ElseIf text IsNot Nothing Then
+                    dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = text
                 End If
                 If ok Then dialog.AcceptButton.PerformClick() Else dialog.CancelButton.PerformClick()
             End Sub
