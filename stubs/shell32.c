@@ -17,10 +17,11 @@ typedef struct {
 extern void *ImageList_Create(int cx, int cy, unsigned flags, int initial, int grow);
 
 /* Fails for a path that does not exist, as on Windows; otherwise gives the index of the
-   system image list's icon for a folder (1) or a file (0). Backslashes are folder separators. */
+   system image list's icon for a folder (1) or a file (0). Backslashes are folder separators.
+   A relative path starts from the current folder, so an empty one is that folder. */
 intptr_t SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int size, int flags)
 {
-    char *local = strdup(path);
+    char *local = strdup(*path ? path : ".");
     struct stat st;
     int found;
     for (char *c = local; *c; c++)

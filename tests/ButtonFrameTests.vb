@@ -8,7 +8,7 @@ Public Class ButtonFrameTests
             Dim mark As String = Path.Combine(profile.Folder, "clicked")
             profile.Start(<Buttons>
                               <%= TestProfile.Button("touch", "/bin/sh", "/bin/sh", "-c ""touch " & mark & """") %>
-                              <%= TestProfile.Button("missing", "/no/such/program") %>
+                              <%= TestProfile.Button("missing", "/no/such/program", "") %>
                           </Buttons>,
                           TestProfile.Setting(
                               <Page Name="0" X_cnt="2" Y_cnt="1" Title="Tools">
@@ -19,7 +19,7 @@ Public Class ButtonFrameTests
             frame.Show()
             Application.DoEvents()
             Assert.Equal(New Size(128, 64), frame.ClientSize)
-            ' Each icon is drawn in its cell; the glass stays clear around them.
+            ' Each icon is drawn in its cell, an empty icon path's too; the glass stays clear around them.
             Using shot As Bitmap = TestProfile.Snapshot(frame)
                 Assert.Equal(255, shot.GetPixel(32, 32).A)
                 Assert.Equal(255, shot.GetPixel(64 + 32, 32).A)
