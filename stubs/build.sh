@@ -4,8 +4,10 @@
 set -e
 cd "$(dirname "$0")"
 mkdir -p lib
-for name in dwmapi user32 ole32; do
+for name in dwmapi ole32; do
     gcc -shared -fPIC -O2 -o "lib/lib$name.so" "$name.c"
 done
-gcc -shared -fPIC -O2 -o lib/libcomctl32.so comctl32.c -l:libgdiplus.so.0
+for name in user32 comctl32; do
+    gcc -shared -fPIC -O2 -o "lib/lib$name.so" "$name.c" -l:libgdiplus.so.0
+done
 gcc -shared -fPIC -O2 -o lib/libshell32.so shell32.c -Llib -lcomctl32 -Wl,-rpath,'$ORIGIN'

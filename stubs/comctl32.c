@@ -1,6 +1,6 @@
 /* Stand-in for the image lists of Windows' comctl32.dll, for the launcher's icons under Mono.
    An image list hands out a plain placeholder icon of its size, whatever the index: a bitmap made
-   by libgdiplus, which libgdiplus takes as an HICON. */
+   by libgdiplus, which libgdiplus takes as an HICON, and which DestroyIcon (user32) frees. */
 #include <stdint.h>
 #include <stdlib.h>
 
@@ -12,6 +12,9 @@ typedef struct {
 
 extern int GdipCreateBitmapFromScan0(int width, int height, int stride, int format,
                                      uint8_t *scan0, void **bitmap);
+extern int GdipGetImageGraphicsContext(void *image, void **graphics);
+extern int GdipGraphicsClear(void *graphics, uint32_t color);
+extern int GdipDeleteGraphics(void *graphics);
 
 ImageList *ImageList_Create(int cx, int cy, unsigned flags, int initial, int grow)
 {
@@ -23,13 +26,12 @@ ImageList *ImageList_Create(int cx, int cy, unsigned flags, int initial, int gro
 
 void *ImageList_GetIcon(ImageList *list, int index, int flags)
 {
-    /* The bitmap draws from these pixels for as long as it lives, so they are never freed. */
-    uint32_t *pixels = malloc(sizeof *pixels * list->cx * list->cy);
-    void *bitmap = 0;
-    for (int i = 0; i < list->cx * list->cy; i++)
-        pixels[i] = 0xFF4682B4;
-    GdipCreateBitmapFromScan0(list->cx, list->cy, list->cx * 4, PIXEL_FORMAT_32BPP_ARGB,
-                              (uint8_t *)pixels, &bitmap);
+    /* With no pixels given, the bitmap holds its own, freed with it. */
+    void *bitmap = 0, *graphics = 0;
+    GdipCreateBitmapFromScan0(list->cx, list->cy, 0, PIXEL_FORMAT_32BPP_ARGB, 0, &bitmap);
+    GdipGetImageGraphicsContext(bitmap, &graphics);
+    GdipGraphicsClear(graphics, 0xFF4682B4);
+    GdipDeleteGraphics(graphics);
     return bitmap;
 }
 

@@ -8,16 +8,27 @@
 /* The layout of the launcher's Win32.SHFILEINFO as Mono marshals it. */
 typedef struct {
     void *hIcon;
-    intptr_t iIcon;
+    int32_t iIcon;
     int32_t dwAttributes;
-    char szDisplayName[256];
+    char szDisplayName[260];
     char szTypeName[80];
 } SHFILEINFO;
 
-extern void *ImageList_Create(int cx, int cy, unsigned flags, int initial, int grow);
+#define SHGFI_ICON 0x100
+#define SHGFI_SMALLICON 0x1
+
+/* The layout of comctl32.c's image list. The system image lists are shell32's own, one of each
+   size for the whole process: SHIL_LARGE, SHIL_SMALL, SHIL_EXTRALARGE, SHIL_SYSSMALL, SHIL_JUMBO. */
+typedef struct {
+    int cx, cy;
+} ImageList;
+static ImageList systemLists[] = {{32, 32}, {16, 16}, {48, 48}, {16, 16}, {256, 256}};
+
+extern void *ImageList_GetIcon(ImageList *list, int index, int flags);
 
 /* Fails for a path that does not exist, as on Windows; otherwise gives the index of the
-   system image list's icon for a folder (1) or a file (0). Backslashes are folder separators.
+   system image list's icon for a folder (1) or a file (0) and, with SHGFI_ICON, a new copy of
+   that icon, large or small, which the caller destroys. Backslashes are folder separators.
    A relative path starts from the current folder, so an empty one is that folder. */
 intptr_t SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int size, int flags)
 {
@@ -32,18 +43,18 @@ intptr_t SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int s
     if (!found)
         return 0;
     info->iIcon = S_ISDIR(st.st_mode) ? 1 : 0;
+    if (flags & SHGFI_ICON)
+        info->hIcon = ImageList_GetIcon(&systemLists[flags & SHGFI_SMALLICON], info->iIcon, 0);
     return 1;
 }
 
-/* Windows exports it by ordinal 727 alone; Mono looks that up as the name "#727". Each call
-   hands out a new list, which the caller destroys. */
+/* Windows exports it by ordinal 727 alone; Mono looks that up as the name "#727". It hands out
+   the shared system list, which is not to be destroyed. */
 int SHGetImageList(int imageList, const void *riid, void **ppv) __asm__("\"#727\"");
 int SHGetImageList(int imageList, const void *riid, void **ppv)
 {
-    /* SHIL_LARGE, SHIL_SMALL, SHIL_EXTRALARGE, SHIL_SYSSMALL, SHIL_JUMBO */
-    static const int sizes[] = {32, 16, 48, 16, 256};
     if (imageList < 0 || imageList > 4)
         return (int)0x80070057; /* E_INVALIDARG */
-    *ppv = ImageList_Create(sizes[imageList], sizes[imageList], 0, 1, 0);
+    *ppv = &systemLists[imageList];
     return 0;
 }

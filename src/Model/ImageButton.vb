@@ -41,6 +41,10 @@ Public Class ImageButton
     Protected Shared Function ImageList_Destroy(ByVal himl As IntPtr) As IntPtr
     End Function
 
+    <DllImport("user32.dll")> _
+    Protected Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Integer
+    End Function
+
     Protected Function CreateIconImage(ByVal path As String) As Image
         Dim pIcon As Image = Nothing
         ' Any path not ending in ".png" (case ignored) goes to GetIconImage. Only PNG files are
@@ -60,6 +64,7 @@ Public Class ImageButton
     ''' <returns></returns>
     Protected Function GetIconImage(ByVal path As String) As Image
         Dim iconList As IntPtr
+        Dim systemList As IntPtr
         Dim result As IntPtr
         Dim iconListGuid As Guid
         Dim bmp As Image
@@ -74,8 +79,8 @@ Public Class ImageButton
         ' 16x16 icon, so index is 0.
         iconList = ImageList_Create(GlobalValues.IconSize, GlobalValues.IconSize, ILC_COLOR Or ILC_MASK, 4, 0)
 
-        'Get the system image list
-        SHGetImageList(SHIL_EXTRALARGE, iconListGuid, iconList)
+        'Get the system image list, which is shared and must not be destroyed
+        SHGetImageList(SHIL_EXTRALARGE, iconListGuid, systemList)
 
         ' With SHGFI_SYSICONINDEX, info.iIcon is the index into the system image list. A zero
         ' result means no icon information was found, and Nothing is returned.
@@ -87,13 +92,16 @@ Public Class ImageButton
 
         'Get the specific icon (by index)
         If Not result.Equals(IntPtr.Zero) Then
+            ' SHGFI_ICON also hands back an icon of its own, which is not used here.
+            DestroyIcon(info.hIcon)
 
             ' Flag 0 asks for the icon drawn normally, using the index filled in by SHGetFileInfo.
-            Dim hIcon As IntPtr = ImageList_GetIcon(iconList, info.iIcon.ToInt32(), 0)
+            Dim hIcon As IntPtr = ImageList_GetIcon(systemList, info.iIcon, 0)
 
             'convert the HICON to an Image object
             Dim icon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
             bmp = icon.ToBitmap()
+            DestroyIcon(hIcon)
         End If
         ImageList_Destroy(iconList)
 

@@ -3,21 +3,21 @@ Imports System.Runtime.InteropServices
 Namespace Model
 Public Module Win32
     ''' <summary>
-    ''' The field order and the fixed string lengths of 256 and 80 must match the native SHFILEINFO
+    ''' The field order and the fixed string lengths of 260 and 80 must match the native SHFILEINFO
     ''' layout, or SHGetFileInfo writes into the wrong fields.
     ''' </summary>
     Public Structure SHFILEINFO
         Public hIcon As IntPtr ' : the handle to the icon that represents the file
-        Public iIcon As IntPtr ' : the index of the icon image within the system image list
+        Public iIcon As Int32 ' : the index of the icon image within the system image list
         Public dwAttributes As Int32 ' : SFGAO_ flags
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)> Public szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
 
     ''' <summary>
     ''' Flags are combined with Or for ImageList_Create.
     ''' </summary>
-    Public Const ILC_MASK As Integer = &H2%
+    Public Const ILC_MASK As Integer = &H1%
     Public Const ILC_COLOR As Integer = &H0%
 
     ''' <summary>
