@@ -3,6 +3,7 @@
    object has IShellLinkW's SetPath, SetArguments and SetWorkingDirectory, and IPersistFile's Save,
    which writes the shortcut as a plain text file: target, arguments and working folder, one a
    line, with backslashes read as folder separators. Its other methods answer E_NOTIMPL. */
+#include <errno.h>
 #include <stddef.h>
 #include <stdint.h>
 #include <stdio.h>
@@ -22,6 +23,7 @@ typedef struct {
 #define E_NOINTERFACE ((HRESULT)0x80004002)
 #define E_FAIL ((HRESULT)0x80004005)
 #define REGDB_E_CLASSNOTREG ((HRESULT)0x80040154)
+#define PATH_NOT_FOUND ((HRESULT)0x80070003) /* HRESULT_FROM_WIN32(ERROR_PATH_NOT_FOUND) */
 #define OLE_GUID(n) {n, 0, 0, {0xC0, 0, 0, 0, 0, 0, 0, 0x46}}
 
 static const GUID CLSID_ShellLink = OLE_GUID(0x00021401);
@@ -141,7 +143,7 @@ static HRESULT save(void *self, const WCHAR *fileName, int remember)
     FILE *file = fopen(name, "w");
     free(name);
     if (!file)
-        return E_FAIL;
+        return errno == ENOENT ? PATH_NOT_FOUND : E_FAIL;
     fprintf(file, "%s\n%s\n%s\n", link->path ? link->path : "",
             link->arguments ? link->arguments : "",
             link->workingDirectory ? link->workingDirectory : "");

@@ -90,8 +90,8 @@ Public Class MakeFormTests
             Assert.NotEqual(shot.GetPixel(3 * 64 + 32, 32), shot.GetPixel(2 * 64 + 32, 32))
         End Using
 
-        ' Only .exe and .lnk, in lower case, fill a cell.
-        For Each other As String In {"notes.txt", "TOOL.EXE"}
+        ' Only .exe and .lnk fill a cell; a name shorter than those is no error.
+        For Each other As String In {"notes.txt", "ab"}
             File.WriteAllText(Path.Combine(profile.Folder, other), "")
             Drop(Path.Combine(profile.Folder, other), 3, 0)
             Assert.Null(form(3, 0))
@@ -102,6 +102,11 @@ Public Class MakeFormTests
         Assert.Equal("game", File.ReadAllText(copy))
         Assert.Equal("Game", form(0, 1).Name)
         Assert.Equal(copy, form(0, 1).LinkPath)
+
+        ' The copy, dropped again from the link folder, stays.
+        Drop(Path.Combine(profile.Folder, ".7Launcher", "link", "Game.lnk"), 1, 1)
+        Assert.Equal("game", File.ReadAllText(copy))
+        Assert.Equal(copy, form(1, 1).LinkPath)
     End Sub
 
     Private Sub Drop(ByVal file As String, ByVal x As Integer, ByVal y As Integer)
@@ -153,6 +158,12 @@ Public Class MakeFormTests
         ChoosePage(1, "Empty")
         ChoosePage(3, "Games")
         Type(0, 0, "c")
+        ' A title that is no file name is reported, and the form stays open.
+        ChoosePage(3, "A/B")
+        TestProfile.Answer(True)
+        TestProfile.Find(Of Button)(form, "btnCreate").PerformClick()
+        Assert.Contains(form, Application.OpenForms.Cast(Of Form))
+        ChoosePage(3, "Games")
         TestProfile.Find(Of Button)(form, "btnCreate").PerformClick()
 
         Assert.Equal({"a", "b", "c"}, XElement.Load(profile.SettingFile("LauncherButton.xml")).Elements("Button").Select(Function(b) b.@Name))
@@ -170,35 +181,16 @@ Public Class MakeFormTests
         Assert.Equal("a", GlobalValues.Page("0")(2, 1).Name)
     End Sub
 
-    ''' <summary>Answers the next dialog: types the text, where given, then OK, or Cancel.</summary>
-    Private Sub Answer(ByVal ok As Boolean, Optional ByVal text As String = Nothing)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
-                If dialog Is Nothing Then Return
-                timer.Dispose()
-                Dim tree As TreeView = dialog.Controls.OfType(Of TreeView).FirstOrDefault()
-                If text IsNot Nothing AndAlso tree IsNot Nothing Then
-                    tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = text)
-                ElseIf text IsNot Nothing Then
-                    dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = text
-                End If
-                If ok Then dialog.AcceptButton.PerformClick() Else dialog.CancelButton.PerformClick()
-            End Sub
-        timer.Start()
-    End Sub
-
     <Fact>
     Public Sub BrowseButtonsFillTheirFieldsAndCancelKeepsThem()
         OpenTools()
         ClickCell(MouseButtons.Left, 1, 0)
         Dim icon As String = profile.PngIcon(Color.Blue)
-        Answer(True, "/bin/ls")
+        TestProfile.Answer(True, "/bin/ls")
         TestProfile.Find(Of Button)(form, "btnLink").PerformClick()
-        Answer(True, "Personal")
+        TestProfile.Answer(True, "Personal")
         TestProfile.Find(Of Button)(form, "btnWorkPath").PerformClick()
-        Answer(True, icon)
+        TestProfile.Answer(True, icon)
         TestProfile.Find(Of Button)(form, "btnIconPath").PerformClick()
         Assert.Equal({"/bin/ls", Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},
                      {form(1, 0).LinkPath, form(1, 0).WorkPath, form(1, 0).IconPath})
@@ -207,7 +199,7 @@ Public Class MakeFormTests
         End Using
 
         For Each browse As String In {"btnLink", "btnWorkPath", "btnIconPath"}
-            Answer(False)
+            TestProfile.Answer(False)
             TestProfile.Find(Of Button)(form, browse).PerformClick()
         Next
         Assert.Equal({"/bin/ls", Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},

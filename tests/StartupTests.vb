@@ -29,6 +29,20 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub AnUnknownPageIsReportedAndStopsTheStart()
+        Using profile As New TestProfile()
+            Environment.CurrentDirectory = Path.Combine(TestProfile.ProgramFolder, "bin")
+            Dim app As New Launcher7.My.MyApplication()
+            Dim args As New Microsoft.VisualBasic.ApplicationServices.StartupEventArgs(
+                New System.Collections.ObjectModel.ReadOnlyCollection(Of String)({"9"}))
+            TestProfile.Answer(True)
+            GetType(Launcher7.My.MyApplication).GetMethod("MyApplication_Startup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(app, {app, args})
+            Assert.True(args.Cancel)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StartupKeepsTheUsersSettings()
         Using profile As New TestProfile()
             profile.Start(<Buttons/>, TestProfile.Setting(<Page Name="5" X_cnt="1" Y_cnt="1" Title="Mine"/>))

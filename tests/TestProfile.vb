@@ -84,6 +84,25 @@ Public NotInheritable Class TestProfile
         Return bmp
     End Function
 
+    ''' <summary>Answers the next dialog: types the text, where given, then OK, or Cancel.</summary>
+    Public Shared Sub Answer(ByVal ok As Boolean, Optional ByVal text As String = Nothing)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                If dialog Is Nothing Then Return
+                timer.Dispose()
+                Dim tree As TreeView = dialog.Controls.OfType(Of TreeView).FirstOrDefault()
+                If text IsNot Nothing AndAlso tree IsNot Nothing Then
+                    tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = text)
+                ElseIf text IsNot Nothing Then
+                    dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = text
+                End If
+                If ok Then dialog.AcceptButton.PerformClick() Else dialog.CancelButton.PerformClick()
+            End Sub
+        timer.Start()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
             form.Dispose()

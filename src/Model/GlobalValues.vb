@@ -72,10 +72,10 @@ Module GlobalValues
             ' at (2,2) and 59x59 in size, leaving 2px on the left and top and 3px on the right and
             ' bottom. A size of 0 or less makes Bitmap throw.
             mSrcImage = New Bitmap(mButtonSize, mButtonSize)
-            Dim g As Graphics = Graphics.FromImage(mSrcImage)
             ' This relative path resolves against the current directory, which startup has already
-            ' moved to the parent folder.
+            ' moved to the parent folder. It is read first, so a missing file leaves no Graphics.
             Dim img As Image = Image.FromFile("data\skins\select_fram.png")
+            Dim g As Graphics = Graphics.FromImage(mSrcImage)
 
             g.SmoothingMode = SmoothingMode.HighQuality
             g.DrawImage(img, 2, 2, mButtonSize - 5, mButtonSize - 5)

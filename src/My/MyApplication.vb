@@ -17,11 +17,12 @@ Namespace My
                 ReadLauncherSetting()
 
                 ' With no argument the setup form opens. Otherwise the first argument is a page
-                ' name, and an unknown name leaves CurrentPage as Nothing.
+                ' name, and an unknown name is a load failure.
                 If e.CommandLine.Count < 1 Then
                     MainForm = New Launcher7.Views.MakeForm()
                 Else
                     Launcher7.Model.GlobalValues.CurrentPage = Launcher7.Model.GlobalValues.Page(e.CommandLine(0))
+                    If CurrentPage Is Nothing Then Throw New ApplicationException("Application page not found error!")
                     MainForm = New Launcher7.Views.ButtonFrame()
                 End If
             Catch ex As Exception
@@ -31,9 +32,8 @@ Namespace My
             End Try
         End Sub
         Private Sub CheckApplicationDirectory()
-            ' The subfolders are created only with the root. If the root exists without the
-            ' setting folder, copying fails.
-            If Not AppDirectory.Exists() Then
+            ' A missing subfolder is created, with the root where that is missing too.
+            If Not AppLinks.Exists() OrElse Not AppSetting.Exists() Then
                 AppDirectory.Create()
                 AppLinks.Create()
                 AppSetting.Create()

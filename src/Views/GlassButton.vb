@@ -74,6 +74,9 @@ Partial Public NotInheritable Class GlassButton
 
             inGrad.Dispose()
             outGrad.Dispose()
+            inGradPath.Dispose()
+            outGradPath.Dispose()
+            btnPath.Dispose()
 
             .DrawImage(Model.GlobalValues.SelectFrame, column * Model.GlobalValues.ButtonSize, row * Model.GlobalValues.ButtonSize)
 

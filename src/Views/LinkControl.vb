@@ -47,12 +47,11 @@ Public NotInheritable Class LinkControl
     ''' </summary>
     Public Sub SetProperties(ByVal filePath As String)
         Dim fi As New FileInfo(filePath)
-        ' Drops the last four characters, so "Notepad.exe" gives "Notepad". A name shorter than
-        ' four characters throws here, before the extension is checked.
-        Dim nameNoExtension As String = fi.Name.Substring(0, fi.Name.Length - 4)
+        ' Drops the extension, so "Notepad.exe" gives "Notepad".
+        Dim nameNoExtension As String = Path.GetFileNameWithoutExtension(fi.Name)
         Dim newPath As String
-        ' The match is case-sensitive, so ".LNK" or ".EXE" falls through and nothing happens.
-        Select Case fi.Extension
+        ' The match ignores case, as Windows does, so ".EXE" is a program too.
+        Select Case fi.Extension.ToLower()
             Case ".lnk"
                 ' With the handlers off, the several assignments end in a single ChangeTextEvent.
                 NotEnableTextChange()
@@ -61,9 +60,11 @@ Public NotInheritable Class LinkControl
                 '.linkファイル内の.linkのパスが常に変わってしまうため、新しいパスで上書き保存する。
                 newPath = Model.GlobalValues.AppLinks.FullName & "\" & fi.Name
                 ' CopyTo does not overwrite, so an existing copy with the same name is deleted
-                ' first.
-                If File.Exists(newPath) Then File.Delete(newPath)
-                fi.CopyTo(newPath)
+                ' first. A shortcut dropped from the link folder itself is already its copy.
+                If Not String.Equals(New FileInfo(newPath).FullName, fi.FullName, StringComparison.OrdinalIgnoreCase) Then
+                    If File.Exists(newPath) Then File.Delete(newPath)
+                    fi.CopyTo(newPath)
+                End If
                 ' Both link and icon point to the copy in the app's link folder, not to the
                 ' dropped file. The argument and working folder keep their earlier values.
                 linkText.Text = newPath

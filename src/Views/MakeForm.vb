@@ -206,6 +206,10 @@ Namespace Views
                     End With
                 Next
             Catch ex As Exception
+                ' A shortcut that cannot be saved, such as one whose title is no file name, is
+                ' reported, and the form stays open.
+                MessageBox.Show(ex.Message)
+                Return
             Finally
                 Marshal.ReleaseComObject(perFil)
                 Marshal.ReleaseComObject(lnkObj)
