@@ -1,7 +1,6 @@
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.IO
-Imports system.Text.RegularExpressions
 Imports System.Xml
 Namespace Model
 ''' <summary>
@@ -11,8 +10,8 @@ Namespace Model
 ''' </summary>
 Module GlobalValues
     Public Const APPLICATION_PATH As String = "\.."
-    Public Const BUTTON_SETTING As String = "LauncherButton.xml"
-    Public Const SETTING_PARAM As String = "LauncherSetting.xml"
+    Public Const BUTTON_FILE As String = "LauncherButton.xml"
+    Public Const SETTING_FILE As String = "LauncherSetting.xml"
     Public Sub ReadApplicationFolder()
         Dim user_path As String = Environment.GetEnvironmentVariable("USERPROFILE")
         Dim folder(2) As DirectoryInfo
@@ -28,7 +27,7 @@ Module GlobalValues
     Public Sub ReadLauncherButtons()
         Try
             Dim doc As XmlDocument = New XmlDocument()
-            doc.Load(AppSetting.FullName + "\LauncherButton.xml")
+            doc.Load(AppSetting.FullName + "\" + BUTTON_FILE)
             Dim buttons As List(Of LauncherButton) = New List(Of LauncherButton)()
 
             For Each tag As XmlNode In doc.SelectNodes("/Buttons/Button")
@@ -48,14 +47,13 @@ Module GlobalValues
     Public Sub ReadLauncherSetting()
         Try
             Dim doc As XmlDocument = New XmlDocument()
-            doc.Load(AppSetting.FullName + "\LauncherSetting.xml")
+            doc.Load(AppSetting.FullName + "\" + SETTING_FILE)
             
             Dim setting As XmlNode = doc.SelectSingleNode("/Setting")
             ' A missing ButtonSize or IconSize node throws NullReferenceException, and non-numeric
             ' text throws FormatException. Both are reported only as the generic setting error.
             mButtonSize = Integer.Parse(setting.SelectSingleNode("ButtonSize").InnerText)
             mIconSize = Integer.Parse(setting.SelectSingleNode("IconSize").InnerText)
-            setting = Nothing
             Dim pages As List(Of LauncherPage) = New List(Of LauncherPage)()
             For Each tag As XmlNode In doc.SelectNodes("/Setting/Page")
                 ' Page cells resolve against mButtonList, so the buttons must already be read.
@@ -71,17 +69,16 @@ Module GlobalValues
             ' The frame is drawn inset in a square of ButtonSize. For example, with 64 it is drawn
             ' at (2,2) and 59x59 in size, leaving 2px on the left and top and 3px on the right and
             ' bottom. A size of 0 or less makes Bitmap throw.
-            mSrcImage = New Bitmap(mButtonSize, mButtonSize)
+            mSelectFrame = New Bitmap(mButtonSize, mButtonSize)
             ' This relative path resolves against the current directory, which startup has already
             ' moved to the parent folder. It is read first, so a missing file leaves no Graphics.
             Dim img As Image = Image.FromFile("data\skins\select_fram.png")
-            Dim g As Graphics = Graphics.FromImage(mSrcImage)
+            Dim g As Graphics = Graphics.FromImage(mSelectFrame)
 
             g.SmoothingMode = SmoothingMode.HighQuality
             g.DrawImage(img, 2, 2, mButtonSize - 5, mButtonSize - 5)
             img.Dispose()
             g.Dispose()
-            g = Nothing
         Catch e As Exception
             Throw New ApplicationException("Application read setting error!")
         End Try
@@ -137,16 +134,15 @@ Module GlobalValues
     End Property
     Public ReadOnly Property SelectFrame() As Image
         Get
-            Return mSrcImage
+            Return mSelectFrame
         End Get
     End Property
     Private mFolder() As DirectoryInfo
     Private mButtonSize As Integer
     Private mIconSize As Integer
-    Private mStrTabele As Dictionary(Of String, String)
     Private mButtonList As Dictionary(Of String, LauncherButton)
     Private mPageList As SortedList(Of String, LauncherPage)
     Private mCurrent As LauncherPage
-    Private mSrcImage As Bitmap
+    Private mSelectFrame As Bitmap
 End Module
 End Namespace

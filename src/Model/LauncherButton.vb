@@ -25,10 +25,10 @@ Public NotInheritable Class LauncherButton
             mTitle = .Attributes("Title").Value.Trim()
         End With
 
-        mLinkTarget = ConvatPath(GetTagValue(buttonTag, "LinkTarget"))
+        mLinkTarget = ExpandPath(GetTagValue(buttonTag, "LinkTarget"))
         mArgument = GetTagValue(buttonTag, "Argument")
-        mWorkPath = ConvatPath(GetTagValue(buttonTag, "WorkPath"))
-        mIconTarget = ConvatPath(GetTagValue(buttonTag, "IconTarget"))
+        mWorkPath = ExpandPath(GetTagValue(buttonTag, "WorkPath"))
+        mIconTarget = ExpandPath(GetTagValue(buttonTag, "IconTarget"))
         mPrivilege = GetTagValue(buttonTag, "Privilege")
     End Sub
     Private Function GetTagValue(ByVal buttonTag As XmlNode, ByVal valueName As String) As String
@@ -44,16 +44,16 @@ Public NotInheritable Class LauncherButton
         End If
         Return True
     End Function
-    Private Function ConvatPath(ByVal line As String) As String
-        Dim buffer As StringBuilder = New System.Text.StringBuilder(line)
+    Private Function ExpandPath(ByVal line As String) As String
+        Dim buffer As StringBuilder = New StringBuilder(line)
         Dim chars() As Char = {"%"c}
 
         ' The non-greedy pattern lets "%A%\%B%" match twice. For example,
         ' "%SystemRoot%\notepad.exe" becomes "C:\Windows\notepad.exe" when SystemRoot is
         ' C:\Windows. An undefined variable returns Nothing, and Replace then removes the token.
         For Each match As Match In Regex.Matches(line, "%.*?%")
-            Dim dir As String = Environment.GetEnvironmentVariable(match.Value.Trim(chars))
-            buffer.Replace(match.Value, dir)
+            Dim value As String = Environment.GetEnvironmentVariable(match.Value.Trim(chars))
+            buffer.Replace(match.Value, value)
         Next
         Return buffer.ToString()
     End Function

@@ -63,7 +63,7 @@ Public NotInheritable Class LauncherPage
             Return mTitle
         End Get
     End Property
-    Default Public ReadOnly Property items(ByVal x As Integer, ByVal y As Integer) As LauncherButton
+    Default Public ReadOnly Property Item(ByVal x As Integer, ByVal y As Integer) As LauncherButton
         Get
             ' Only the upper bounds are checked. A negative index throws IndexOutOfRangeException.
             If x < mXCount AndAlso y < mYCount Then

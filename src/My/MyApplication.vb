@@ -7,7 +7,7 @@ Namespace My
         Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
             ' Moves to the parent of the startup folder. For example, "C:\App\bin" becomes
             ' "C:\App\bin\..". The relative "data" paths resolve from there.
-            environment.CurrentDirectory += APPLICATION_PATH
+            Environment.CurrentDirectory += APPLICATION_PATH
             Try
                 ' The order matters. Folders come first, then the default files are copied, then
                 ' buttons are read before the page settings.
@@ -21,7 +21,7 @@ Namespace My
                 If e.CommandLine.Count < 1 Then
                     MainForm = New Launcher7.Views.MakeForm()
                 Else
-                    Launcher7.Model.GlobalValues.CurrentPage = Launcher7.Model.GlobalValues.Page(e.CommandLine(0))
+                    CurrentPage = Page(e.CommandLine(0))
                     If CurrentPage Is Nothing Then Throw New ApplicationException("Application page not found error!")
                     MainForm = New Launcher7.Views.ButtonFrame()
                 End If
@@ -39,17 +39,17 @@ Namespace My
                 AppSetting.Create()
             End If
 
-            Dim db As DirectoryInfo = New DirectoryInfo("data")
-            Dim dir As String
+            Dim dataFolder As DirectoryInfo = New DirectoryInfo("data")
+            Dim copyPath As String
 
-            For Each fil As FileInfo In db.GetFiles()
+            For Each fil As FileInfo In dataFolder.GetFiles()
                 If fil.Extension = ".xml" Then
-                    dir = String.Format("{0}\{1}", AppSetting.FullName, fil.Name)
+                    copyPath = String.Format("{0}\{1}", AppSetting.FullName, fil.Name)
 
                     ' Only missing files are copied, so existing user settings are never
                     ' overwritten.
-                    If Not File.Exists(dir) Then
-                        fil.CopyTo(dir, True)
+                    If Not File.Exists(copyPath) Then
+                        fil.CopyTo(copyPath, True)
                     End If
                 End If
             Next
