@@ -65,7 +65,7 @@ Public Class MakeFormTests
         OpenTools()
         ClickCell(MouseButtons.Left, 1, 0)
         Assert.Equal({"sh", "sh title", "/bin/sh", "-c true", "", "/bin/sh"}, Fields())
-        Assert.True(form.IsSelect(1, 0))
+        Assert.True(form.IsSelected(1, 0))
 
         Field("titleText").Text = "Shell"
         Assert.Equal("Shell", form(1, 0).Title)

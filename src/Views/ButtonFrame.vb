@@ -42,7 +42,7 @@ Partial Public NotInheritable Class ButtonFrame
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
         GlassSetting()
-        SettingResorce(GlobalValues.CurrentPage)
+        SettingResource(GlobalValues.CurrentPage)
         FrameLocationSetting(Me)
     End Sub
 
@@ -102,7 +102,7 @@ Partial Public NotInheritable Class ButtonFrame
 
     End Sub
 
-    Private Sub SettingResorce(ByVal pPage As LauncherPage)
+    Private Sub SettingResource(ByVal pPage As LauncherPage)
         Me.Text = pPage.Title
         ' The client area is exactly the grid, so cell (c, r) covers c * ButtonSize, r *
         ' ButtonSize.
@@ -207,9 +207,9 @@ Partial Public NotInheritable Class ButtonFrame
             AndAlso buttonY >= 0 AndAlso buttonY < glassBtn.GetLength(1) _
             AndAlso Not glassBtn(buttonX, buttonY) Is Nothing Then
             Try
-                Dim psi As Process = New Process
+                Dim proc As Process = New Process
                 Dim btn As GlassButton = glassBtn(buttonX, buttonY)
-                With psi.StartInfo()
+                With proc.StartInfo()
                     .FileName = btn.LinkPath
                     .Arguments = btn.Argument
                     .WorkingDirectory = btn.WorkPath
@@ -219,7 +219,7 @@ Partial Public NotInheritable Class ButtonFrame
                         .Verb = "runas"
                     End If
                 End With
-                psi.Start()
+                proc.Start()
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try

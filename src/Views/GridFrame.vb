@@ -26,7 +26,7 @@ Public NotInheritable Class GridFrame
         For y As Integer = 0 To Math.Min(ClientSize.Height \ size, CELL_COUNT - 1)
             For x As Integer = 0 To Math.Min(ClientSize.Width \ size, CELL_COUNT - 1)
                 Dim cell As New Rectangle(x * size, y * size, size - 1, size - 1)
-                If form.IsSelect(x, y) Then
+                If form.IsSelected(x, y) Then
                     e.Graphics.FillRectangle(Brushes.LightSkyBlue, cell)
                 End If
                 e.Graphics.DrawRectangle(Pens.Gray, cell)

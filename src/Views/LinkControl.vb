@@ -9,7 +9,7 @@ Public NotInheritable Class LinkControl
         EnableTextChange()
     End Sub
     ''' <summary>
-    ''' Call this only after NotEnableTextChange. Calling it twice adds each handler twice and
+    ''' Call this only after DisableTextChange. Calling it twice adds each handler twice and
     ''' doubles every ChangeTextEvent.
     ''' </summary>
     Private Sub EnableTextChange()
@@ -20,7 +20,7 @@ Public NotInheritable Class LinkControl
         AddHandler workPathText.TextChanged, AddressOf controlTextChanged
         AddHandler iconPathText.TextChanged, AddressOf controlTextChanged
     End Sub
-    Private Sub NotEnableTextChange()
+    Private Sub DisableTextChange()
         RemoveHandler nameText.TextChanged, AddressOf controlTextChanged
         RemoveHandler titleText.TextChanged, AddressOf controlTextChanged
         RemoveHandler linkText.TextChanged, AddressOf controlTextChanged
@@ -32,8 +32,8 @@ Public NotInheritable Class LinkControl
     ''' Clears all six fields without raising ChangeTextEvent, because the handlers are detached
     ''' during the reset.
     ''' </summary>
-    Public Sub SetProperties()
-        NotEnableTextChange()
+    Public Sub ClearProperties()
+        DisableTextChange()
         nameText.Text = String.Empty
         titleText.Text = String.Empty
         linkText.Text = String.Empty
@@ -54,7 +54,7 @@ Public NotInheritable Class LinkControl
         Select Case fi.Extension.ToLower()
             Case ".lnk"
                 ' With the handlers off, the several assignments end in a single ChangeTextEvent.
-                NotEnableTextChange()
+                DisableTextChange()
                 nameText.Text = nameNoExtension
                 titleText.Text = nameNoExtension
                 '.linkファイル内の.linkのパスが常に変わってしまうため、新しいパスで上書き保存する。
@@ -72,7 +72,7 @@ Public NotInheritable Class LinkControl
                 EnableTextChange()
                 RaiseEvent ChangeTextEvent(Me)
             Case ".exe"
-                NotEnableTextChange()
+                DisableTextChange()
                 nameText.Text = nameNoExtension
                 titleText.Text = nameNoExtension
                 workPathText.Text = fi.DirectoryName
@@ -82,9 +82,9 @@ Public NotInheritable Class LinkControl
                 RaiseEvent ChangeTextEvent(Me)
         End Select
     End Sub
-    Public Sub SetProperties(ByVal param As AdjustButton)
-        NotEnableTextChange()
-        With param
+    Public Sub SetProperties(ByVal button As AdjustButton)
+        DisableTextChange()
+        With button
             nameText.Text = .Name
             titleText.Text = .Title
             linkText.Text = .LinkPath

@@ -12,9 +12,9 @@ Namespace Views
 
 #Region "フォームローカルフィールド"
         ''' <summary>選択されているページ番号</summary>
-        Private sltIdx As Integer
+        Private selectedPage As Integer
         ''' <summary>選択されているセル位置</summary>
-        Private sltX, sltY As Integer
+        Private selectedX, selectedY As Integer
         ''' <summary>ページタイトル</summary>
         Private pageTitle As String()
         ''' <summary>ボタンマップ</summary>
@@ -31,7 +31,7 @@ Namespace Views
             ReDim adjustMap(0 To 10, 0 To 20, 0 To 20)
             ' 任意の設定変更用データよりボタン座標マップ作成
             CreateAdjustMap()
-            sltIdx = 0
+            selectedPage = 0
             pageTitleText.Text = pageTitle(0)
         End Sub
 
@@ -86,23 +86,23 @@ Namespace Views
         ''' <remarks>Dropイベントのmain</remarks>
         Private Sub mainGrid_DropFile(ByVal send As Object, ByVal drgevent As Windows.Forms.DragEventArgs, ByVal filePath As String, ByVal x As Integer, ByVal y As Integer) Handles mainGrid.DropFile
 
-            sltX = x
-            sltY = y
+            selectedX = x
+            selectedY = y
             rightLinkCon.SetProperties(filePath)
             Me.Invalidate(True)
         End Sub
 
         Private Sub mainGrid_ClickGrid(ByVal send As Object, ByVal x As Integer, ByVal y As Integer) Handles mainGrid.ClickGrid
-            sltX = x
-            sltY = y
+            selectedX = x
+            selectedY = y
             ' The selection is stored even when the click falls outside the map; an empty or
             ' outside cell only clears the editor.
             If x >= 0 AndAlso x < adjustMap.GetLength(1) AndAlso _
             y >= 0 AndAlso y < adjustMap.GetLength(2) AndAlso _
-            (adjustMap(sltIdx, sltX, sltY) IsNot Nothing) Then
-                rightLinkCon.SetProperties(adjustMap(sltIdx, sltX, sltY))
+            (adjustMap(selectedPage, selectedX, selectedY) IsNot Nothing) Then
+                rightLinkCon.SetProperties(adjustMap(selectedPage, selectedX, selectedY))
             Else
-                rightLinkCon.SetProperties()
+                rightLinkCon.ClearProperties()
             End If
         End Sub
 
@@ -110,8 +110,8 @@ Namespace Views
 
             ' Deletes at the given cell, which need not be the selected one; the selection itself
             ' is left as it was.
-            adjustMap(sltIdx, x, y) = Nothing
-            rightLinkCon.SetProperties()
+            adjustMap(selectedPage, x, y) = Nothing
+            rightLinkCon.ClearProperties()
         End Sub
 
 #End Region
@@ -122,10 +122,10 @@ Namespace Views
 
             ' An empty cell gets a button on its first edit, and every later edit overwrites all
             ' six fields and reloads the image.
-            If adjustMap(sltIdx, sltX, sltY) Is Nothing Then
-                adjustMap(sltIdx, sltX, sltY) = New AdjustButton
+            If adjustMap(selectedPage, selectedX, selectedY) Is Nothing Then
+                adjustMap(selectedPage, selectedX, selectedY) = New AdjustButton
             End If
-            With adjustMap(sltIdx, sltX, sltY)
+            With adjustMap(selectedPage, selectedX, selectedY)
                 .Name = sender.LinkName
                 .Title = sender.Title
                 .Argument = sender.Argument
@@ -144,11 +144,11 @@ Namespace Views
             ' pageTitle stays Nothing until OnLoad, so changes raised while the form is still
             ' being built are ignored.
             If pageTitle IsNot Nothing Then
-                ' The choices are "0" to "9", so sltIdx stays within 0 to 9 and index 10 of the
-                ' arrays is never selected.
-                sltIdx = Integer.Parse(Me.pageChoice.Text)
-                pageTitleText.Text = pageTitle(sltIdx)
-                rightLinkCon.SetProperties()
+                ' The choices are "0" to "9", so selectedPage stays within 0 to 9 and index 10 of
+                ' the arrays is never selected.
+                selectedPage = Integer.Parse(Me.pageChoice.Text)
+                pageTitleText.Text = pageTitle(selectedPage)
+                rightLinkCon.ClearProperties()
                 Me.Invalidate(True)
                 ' Mono passes Invalidate(True) on to the panels only, not to the grid inside.
                 mainGrid.Invalidate()
@@ -160,50 +160,47 @@ Namespace Views
 
         Private Sub pageTitleText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pageTitleText.TextChanged
 
-            pageTitle(sltIdx) = pageTitleText.Text
+            pageTitle(selectedPage) = pageTitleText.Text
         End Sub
 
 #End Region
 
 #Region "btnCreate"
         Private Sub btnCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreate.Click
-            Dim usrProf As String
-            Dim iconList As New SortedList(Of String, AdjustButton)
+            Dim userProfile As String
+            Dim buttonList As New SortedList(Of String, AdjustButton)
             ' The 3D array is walked page by page, so when two buttons share a Name the one on the
             ' lowest page and cell is kept.
             For Each button As AdjustButton In adjustMap
                 If button Is Nothing Then
                     Continue For
-                ElseIf iconList.ContainsKey(button.Name) = True Then
+                ElseIf buttonList.ContainsKey(button.Name) Then
                     Continue For
                 End If
-                iconList.Add(button.Name, button)
+                buttonList.Add(button.Name, button)
             Next
-            CreateButtonList(iconList)
+            CreateButtonList(buttonList)
             ' Must run before the shortcut loop: it clears the titles of pages with no buttons,
             ' which the loop then skips.
-            CreateSettingPrm()
+            CreateSettingFile()
             ' One shell link object is reused for every page; each Save writes its current path
             ' and arguments.
-            Dim lnkObj As New ShellLinkObject
-            Dim perFil As IPersistFile = CType(lnkObj, IPersistFile)
-            usrProf = Environment.GetEnvironmentVariable("USERPROFILE")
+            Dim shellLink As New ShellLinkObject
+            Dim persistFile As IPersistFile = CType(shellLink, IPersistFile)
+            userProfile = Environment.GetEnvironmentVariable("USERPROFILE")
             Try
                 For i As Integer = 0 To 9
                     If pageTitle(i) = "" Then
                         Continue For
                     End If
-                    Dim isLink As IShellLink = CType(lnkObj, IShellLink)
-                    isLink.SetPath(Environment.CurrentDirectory & "\bin\7Launcher.exe")
+                    Dim link As IShellLink = CType(shellLink, IShellLink)
+                    link.SetPath(Environment.CurrentDirectory & "\bin\7Launcher.exe")
                     ' The page index is passed to the launcher as its only argument.
-                    isLink.SetArguments(i.ToString())
-                    isLink.SetWorkingDirectory(Environment.CurrentDirectory & "\bin")
-                    isLink = Nothing
-                    With CType(lnkObj, IPersistFile)
-                        ' The shortcut is named after the page title, so two pages with the same
-                        ' title write the same file and the later page wins.
-                        .Save(usrProf & "\" & pageTitle(i) & ".lnk", False)
-                    End With
+                    link.SetArguments(i.ToString())
+                    link.SetWorkingDirectory(Environment.CurrentDirectory & "\bin")
+                    ' The shortcut is named after the page title, so two pages with the same
+                    ' title write the same file and the later page wins.
+                    persistFile.Save(userProfile & "\" & pageTitle(i) & ".lnk", False)
                 Next
             Catch ex As Exception
                 ' A shortcut that cannot be saved, such as one whose title is no file name, is
@@ -211,55 +208,54 @@ Namespace Views
                 MessageBox.Show(ex.Message)
                 Return
             Finally
-                Marshal.ReleaseComObject(perFil)
-                Marshal.ReleaseComObject(lnkObj)
+                Marshal.ReleaseComObject(persistFile)
+                Marshal.ReleaseComObject(shellLink)
             End Try
-            Process.Start("explorer", usrProf)
+            Process.Start("explorer", userProfile)
             Application.Exit()
         End Sub
         ''' <summary>指定されたXMLデータの作成</summary>
-        Private Sub CreateButtonList(ByVal iconList As SortedList(Of String, AdjustButton))
+        Private Sub CreateButtonList(ByVal buttonList As SortedList(Of String, AdjustButton))
             Dim xmlDefinition = New System.Xml.XmlDocument
             With xmlDefinition
                 .AppendChild(.CreateXmlDeclaration("1.0", "UTF-8", ""))
                 .AppendChild(.CreateElement("Buttons"))
             End With
-            For Each button As AdjustButton In iconList.Values
-                Dim butElm = xmlDefinition.CreateElement("Button")
-                With butElm
+            For Each button As AdjustButton In buttonList.Values
+                Dim buttonElement = xmlDefinition.CreateElement("Button")
+                With buttonElement
                     .SetAttribute("Name", button.Name)
                     .SetAttribute("Title", button.Title)
                 End With
-                Dim elemt = xmlDefinition.CreateElement("LinkTarget")
+                Dim element = xmlDefinition.CreateElement("LinkTarget")
                 ' Empty fields still get an empty element, so every Button has the same five
                 ' children in the same order.
                 If button.LinkPath <> "" Then
-                    elemt.AppendChild(xmlDefinition.CreateTextNode(button.LinkPath))
+                    element.AppendChild(xmlDefinition.CreateTextNode(button.LinkPath))
                 End If
-                butElm.AppendChild(elemt)
-                elemt = xmlDefinition.CreateElement("Argument")
+                buttonElement.AppendChild(element)
+                element = xmlDefinition.CreateElement("Argument")
                 If button.Argument <> "" Then
-                    elemt.AppendChild(xmlDefinition.CreateTextNode(button.Argument))
+                    element.AppendChild(xmlDefinition.CreateTextNode(button.Argument))
                 End If
-                butElm.AppendChild(elemt)
-                elemt = xmlDefinition.CreateElement("WorkPath")
+                buttonElement.AppendChild(element)
+                element = xmlDefinition.CreateElement("WorkPath")
                 If button.WorkPath <> "" Then
-                    elemt.AppendChild(xmlDefinition.CreateTextNode(button.WorkPath))
+                    element.AppendChild(xmlDefinition.CreateTextNode(button.WorkPath))
                 End If
-                butElm.AppendChild(elemt)
-                elemt = xmlDefinition.CreateElement("IconTarget")
+                buttonElement.AppendChild(element)
+                element = xmlDefinition.CreateElement("IconTarget")
                 If button.IconPath <> "" Then
-                    elemt.AppendChild(xmlDefinition.CreateTextNode(button.IconPath))
+                    element.AppendChild(xmlDefinition.CreateTextNode(button.IconPath))
                 End If
-                butElm.AppendChild(elemt)
-                elemt = xmlDefinition.CreateElement("Privilege")
-                butElm.AppendChild(elemt)
-                xmlDefinition.SelectSingleNode("/Buttons").AppendChild(butElm)
+                buttonElement.AppendChild(element)
+                element = xmlDefinition.CreateElement("Privilege")
+                buttonElement.AppendChild(element)
+                xmlDefinition.SelectSingleNode("/Buttons").AppendChild(buttonElement)
             Next
-            xmlDefinition.Save(GlobalValues.AppSetting.FullName & "\LauncherButton.xml")
-            Return
+            xmlDefinition.Save(GlobalValues.AppSetting.FullName & "\" & GlobalValues.BUTTON_FILE)
         End Sub
-        Private Sub CreateSettingPrm()
+        Private Sub CreateSettingFile()
 
             Dim xmlDefinition = New System.Xml.XmlDocument
             With xmlDefinition
@@ -267,12 +263,12 @@ Namespace Views
                 .AppendChild(.CreateElement("Setting"))
             End With
             With xmlDefinition.SelectSingleNode("/Setting")
-                Dim elemt = xmlDefinition.CreateElement("ButtonSize")
-                elemt.AppendChild(xmlDefinition.CreateTextNode("64"))
-                .AppendChild(elemt)
-                elemt = xmlDefinition.CreateElement("IconSize")
-                elemt.AppendChild(xmlDefinition.CreateTextNode("48"))
-                .AppendChild(elemt)
+                Dim element = xmlDefinition.CreateElement("ButtonSize")
+                element.AppendChild(xmlDefinition.CreateTextNode("64"))
+                .AppendChild(element)
+                element = xmlDefinition.CreateElement("IconSize")
+                element.AppendChild(xmlDefinition.CreateTextNode("48"))
+                .AppendChild(element)
             End With
             For i = 0 To 9
                 Dim x_max, y_max As Integer
@@ -303,21 +299,21 @@ Namespace Views
                     .SetAttribute("Title", pageTitle(i))
                 End With
                 For j = 0 To y_max - 1
-                    Dim rowElemt = xmlDefinition.CreateElement("Row")
+                    Dim rowElement = xmlDefinition.CreateElement("Row")
                     ' Every cell up to the extent is written; gaps, and buttons with an empty
                     ' Name, become empty Column elements.
                     For k = 0 To x_max - 1
-                        Dim columnElmt = xmlDefinition.CreateElement("Column")
+                        Dim columnElement = xmlDefinition.CreateElement("Column")
                         If adjustMap(i, k, j) IsNot Nothing AndAlso adjustMap(i, k, j).Name <> "" Then
-                            columnElmt.AppendChild(xmlDefinition.CreateTextNode(adjustMap(i, k, j).Name))
+                            columnElement.AppendChild(xmlDefinition.CreateTextNode(adjustMap(i, k, j).Name))
                         End If
-                        rowElemt.AppendChild(columnElmt)
+                        rowElement.AppendChild(columnElement)
                     Next
-                    pageElement.AppendChild(rowElemt)
+                    pageElement.AppendChild(rowElement)
                 Next
                 xmlDefinition.SelectSingleNode("/Setting").AppendChild(pageElement)
             Next
-            xmlDefinition.Save(GlobalValues.AppSetting.FullName & "\LauncherSetting.xml")
+            xmlDefinition.Save(GlobalValues.AppSetting.FullName & "\" & GlobalValues.SETTING_FILE)
         End Sub
 
 #End Region
@@ -328,14 +324,14 @@ Namespace Views
         Default Public ReadOnly Property AdjustButtonCell(ByVal x As Integer, ByVal y As Integer) As AdjustButton
             Get
                 ' Reads only the current page and does no bounds check.
-                Return adjustMap(sltIdx, x, y)
+                Return adjustMap(selectedPage, x, y)
             End Get
         End Property
 
-        Public ReadOnly Property IsSelect(ByVal x, ByVal y) As Boolean
+        Public ReadOnly Property IsSelected(ByVal x As Integer, ByVal y As Integer) As Boolean
             Get
                 ' True only when both coordinates match the selected cell.
-                Return If(x <> sltX OrElse y <> sltY, False, True)
+                Return x = selectedX AndAlso y = selectedY
             End Get
         End Property
 #End Region
