@@ -17,14 +17,19 @@ typedef struct {
 #define SHGFI_ICON 0x100
 #define SHGFI_SMALLICON 0x1
 
-/* The layout of comctl32.c's image list. The system image lists are shell32's own, one of each
-   size for the whole process: SHIL_LARGE, SHIL_SMALL, SHIL_EXTRALARGE, SHIL_SYSSMALL, SHIL_JUMBO. */
-typedef struct {
-    int cx, cy;
-} ImageList;
-static ImageList systemLists[] = {{32, 32}, {16, 16}, {48, 48}, {16, 16}, {256, 256}};
+extern void *ImageList_Create(int cx, int cy, unsigned flags, int initial, int grow);
+extern void *ImageList_GetIcon(void *list, int index, int flags);
 
-extern void *ImageList_GetIcon(ImageList *list, int index, int flags);
+/* The system image lists, one of each size for the whole process, made by comctl32 on first use:
+   SHIL_LARGE, SHIL_SMALL, SHIL_EXTRALARGE, SHIL_SYSSMALL, SHIL_JUMBO. */
+static void *systemList(int which)
+{
+    static const int sizes[] = {32, 16, 48, 16, 256};
+    static void *lists[5];
+    if (!lists[which])
+        lists[which] = ImageList_Create(sizes[which], sizes[which], 0, 1, 0);
+    return lists[which];
+}
 
 /* Fails for a path that does not exist, as on Windows; otherwise gives the index of the
    system image list's icon for a folder (1) or a file (0) and, with SHGFI_ICON, a new copy of
@@ -44,7 +49,7 @@ intptr_t SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int s
         return 0;
     info->iIcon = S_ISDIR(st.st_mode) ? 1 : 0;
     if (flags & SHGFI_ICON)
-        info->hIcon = ImageList_GetIcon(&systemLists[flags & SHGFI_SMALLICON], info->iIcon, 0);
+        info->hIcon = ImageList_GetIcon(systemList(flags & SHGFI_SMALLICON), info->iIcon, 0);
     return 1;
 }
 
@@ -55,6 +60,6 @@ int SHGetImageList(int imageList, const void *riid, void **ppv)
 {
     if (imageList < 0 || imageList > 4)
         return (int)0x80070057; /* E_INVALIDARG */
-    *ppv = &systemLists[imageList];
+    *ppv = systemList(imageList);
     return 0;
 }
