@@ -59,9 +59,8 @@ Public Class ButtonFrameTests
                 Assert.Equal(0, shot.GetPixel(64 + 5, 32).A)
             End Using
 
-            Dim other As New Form()
-            other.Show()
-            other.Focus()
+            ' Focus going to another program: the frame still holds it while it closes.
+            TestProfile.Raise(frame, "OnLostFocus", EventArgs.Empty)
             Application.DoEvents()
             Assert.True(frame.IsDisposed)
         End Using

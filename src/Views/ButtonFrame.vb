@@ -229,6 +229,9 @@ Partial Public NotInheritable Class ButtonFrame
     End Sub
 
     Private Sub ButtonFrame_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+        ' Closing the form can raise LostFocus again. While detached, that cannot call
+        ' Application.Exit a second time.
+        RemoveHandler Me.LostFocus, AddressOf ButtonFrame_LostFocus
         Application.Exit()
     End Sub
 
