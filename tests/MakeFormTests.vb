@@ -186,13 +186,16 @@ Public Class MakeFormTests
         OpenTools()
         ClickCell(MouseButtons.Left, 1, 0)
         Dim icon As String = profile.PngIcon(Color.Blue)
-        TestProfile.Answer(True, "/bin/ls")
+        ' The launcher itself: Mono's file dialog can fail to paint a folder as big as /bin, and the
+        ' next run's dialog starts in the folder of this pick, which must stay.
+        Dim program As String = TestProfile.ProgramFolder & "/bin/7Launcher.exe"
+        TestProfile.Answer(True, program)
         TestProfile.Find(Of Button)(form, "btnLink").PerformClick()
         TestProfile.Answer(True, "Personal")
         TestProfile.Find(Of Button)(form, "btnWorkPath").PerformClick()
         TestProfile.Answer(True, icon)
         TestProfile.Find(Of Button)(form, "btnIconPath").PerformClick()
-        Assert.Equal({"/bin/ls", Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},
+        Assert.Equal({program, Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},
                      {form(1, 0).LinkPath, form(1, 0).WorkPath, form(1, 0).IconPath})
         Using shot As Bitmap = TestProfile.Snapshot(grid)
             Assert.Equal(Color.Blue.ToArgb(), shot.GetPixel(64 + 32, 32).ToArgb())
@@ -202,7 +205,7 @@ Public Class MakeFormTests
             TestProfile.Answer(False)
             TestProfile.Find(Of Button)(form, browse).PerformClick()
         Next
-        Assert.Equal({"/bin/ls", Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},
+        Assert.Equal({program, Environment.GetFolderPath(Environment.SpecialFolder.Personal), icon},
                      {Field("linkText").Text, Field("workPathText").Text, Field("iconPathText").Text})
     End Sub
 End Class
