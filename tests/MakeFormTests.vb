@@ -186,8 +186,7 @@ Public Class MakeFormTests
         OpenTools()
         ClickCell(MouseButtons.Left, 1, 0)
         Dim icon As String = profile.PngIcon(Color.Blue)
-        ' The launcher itself: Mono's file dialog can fail to paint a folder as big as /bin, and the
-        ' next run's dialog starts in the folder of this pick, which must stay.
+        ' The launcher itself: Mono's file dialog can fail to paint a folder as big as /bin.
         Dim program As String = TestProfile.ProgramFolder & "/bin/7Launcher.exe"
         TestProfile.Answer(True, program)
         TestProfile.Find(Of Button)(form, "btnLink").PerformClick()
